@@ -1,0 +1,35 @@
+Namespace My.Resources
+
+    'The program's resources, read from My Project/Resources.resx.
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Private resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("TSConfig.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend ReadOnly Property TS_Logo() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("TS_Logo", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+End Namespace

@@ -1,0 +1,86 @@
+Public Class main
+
+    Public softwareversie As String = ""
+    Public RequestFirmwareUpdate As Boolean = False
+    Public ConnectMode As String = "normal"
+    Public DemoMode As Boolean = False
+    Public ComCount As Integer
+    Public IgnoreChange As Boolean = False
+    Public Commfalsecounter As Integer
+
+    Private Sub main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        BaudRateValueDefault = 9600
+        BaudRateValue = BaudRateValueDefault
+        ReDim Recbuf(8191)
+        ' The help setting is applied as the options dialog applies it.
+        If CInt(Val(GetSetting(Application.ProductName, "options", "help", "1"))) = 1 Then
+            TextBoxHelp.Visible = True
+            GroupBoxHelp.Text = "Help"
+            TextBoxHelp.Text = "Click anywhere to show help on topics..."
+        Else
+            TextBoxHelp.Visible = False
+            GroupBoxHelp.Text = "Help (disabled in options)"
+        End If
+    End Sub
+
+    Private Sub main_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        OpenConnect()
+    End Sub
+
+    Private Sub main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ApplicationIsClosing = True
+        If SerPort.IsOpen Then SerPort.Close()
+    End Sub
+
+    Private Sub OpenConnect()
+        connect.ShowDialog(Me)
+    End Sub
+
+    Private Sub ConnectToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConnectToolStripMenuItem.Click
+        OpenConnect()
+    End Sub
+
+    Private Sub TimeClockToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TimeClockToolStripMenuItem.Click
+        timeclock.ShowDialog(Me)
+    End Sub
+
+    Private Sub OptionsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OptionsToolStripMenuItem.Click
+        options.ShowDialog(Me)
+    End Sub
+
+    Public Sub LoadClockData()
+    End Sub
+
+    ''' <summary>
+    ''' Waits ms milliseconds while the window goes on working.
+    ''' </summary>
+    Public Sub Wacht(ByVal ms As Integer)
+        TimDelayTimeOut = False
+        TimerWacht.Interval = ms
+        TimerWacht.Start()
+        Do Until TimDelayTimeOut
+            Application.DoEvents()
+        Loop
+    End Sub
+
+    Private Sub TimerWacht_Tick(sender As Object, e As EventArgs) Handles TimerWacht.Tick
+        TimerWacht.Stop()
+        TimDelayTimeOut = True
+    End Sub
+
+    Private Sub TimRecTimeout_Tick(sender As Object, e As EventArgs) Handles TimRecTimeout.Tick
+        TimRecTimeout.Stop()
+        RecTimeOut = True
+    End Sub
+
+    Private Sub TimerTx_Tick(sender As Object, e As EventArgs) Handles TimerTx.Tick
+        TimerTx.Stop()
+        LabelTx.BackColor = SystemColors.Control
+    End Sub
+
+    Private Sub TimerRx_Tick(sender As Object, e As EventArgs) Handles TimerRx.Tick
+        TimerRx.Stop()
+        LabelRx.BackColor = SystemColors.Control
+    End Sub
+
+End Class
