@@ -20,7 +20,7 @@ Partial Class main
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.SerPort = New System.IO.Ports.SerialPort(Me.components)
+        Me.SerPort = New TSConfig.SerialPortMono(Me.components)
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.ConnectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.TimeClockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -38,6 +38,7 @@ Partial Class main
         Me.TimerRx = New System.Windows.Forms.Timer(Me.components)
         Me.TimRecTimeout = New System.Windows.Forms.Timer(Me.components)
         Me.TimerWacht = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerReceive = New System.Windows.Forms.Timer(Me.components)
         Me.MenuStrip1.SuspendLayout()
         Me.StatusStrip1.SuspendLayout()
         Me.PanelMode.SuspendLayout()
@@ -134,6 +135,11 @@ Partial Class main
         Me.TextBoxHelp.ReadOnly = True
         Me.TextBoxHelp.TabIndex = 0
         '
+        'TimerReceive
+        '
+        Me.TimerReceive.Enabled = True
+        Me.TimerReceive.Interval = 10
+        '
         'main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -158,7 +164,7 @@ Partial Class main
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents SerPort As System.IO.Ports.SerialPort
+    Friend WithEvents SerPort As TSConfig.SerialPortMono
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents ConnectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TimeClockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -176,4 +182,5 @@ Partial Class main
     Friend WithEvents TimerRx As System.Windows.Forms.Timer
     Friend WithEvents TimRecTimeout As System.Windows.Forms.Timer
     Friend WithEvents TimerWacht As System.Windows.Forms.Timer
+    Friend WithEvents TimerReceive As System.Windows.Forms.Timer
 End Class

@@ -73,6 +73,18 @@ Public Class main
         RecTimeOut = True
     End Sub
 
+    ''' <summary>
+    ''' While a reply is awaited, moves the waiting bytes into Recbuf once SerPort's threshold is
+    ''' reached (what DataReceived would do).
+    ''' </summary>
+    Private Sub TimerReceive_Tick(sender As Object, e As EventArgs) Handles TimerReceive.Tick
+        If Ontvangst OrElse Not SerPort.IsOpen Then Exit Sub
+        If SerPort.BytesToRead >= SerPort.ReceivedBytesThreshold Then
+            RecCount = SerPort.Read(Recbuf, 0, SerPort.BytesToRead)
+            Ontvangst = True
+        End If
+    End Sub
+
     Private Sub TimerTx_Tick(sender As Object, e As EventArgs) Handles TimerTx.Tick
         TimerTx.Stop()
         LabelTx.BackColor = SystemColors.Control

@@ -32,11 +32,12 @@ Module Ui
                                     Next
                                     Connected = False
                                     ApplicationIsClosing = False
+                                    IgnoreTimeOut = False
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        If Not t.Join(180000) Then Throw New TimeoutException("the forms did not finish")
+        If Not t.Join(60000) Then Throw New TimeoutException("the forms did not finish")
         If failure IsNot Nothing Then failure.Throw()
     End Sub
 
@@ -77,6 +78,14 @@ Module Ui
         tm.Start()
         Return texts
     End Function
+
+    ''' <summary>Starts or stops the converter's stand-in (stubs/converter.sh).</summary>
+    Sub StandIn(args As String)
+        Dim info As New Diagnostics.ProcessStartInfo("bash", Environment.GetEnvironmentVariable("TSCONFIG_CONVERTER") & " " & args) With {.UseShellExecute = False}
+        Using p = Diagnostics.Process.Start(info)
+            p.WaitForExit()
+        End Using
+    End Sub
 
     ''' <summary>Lets the forms work until cond holds; False when ms pass first.</summary>
     Function WaitUntil(cond As Func(Of Boolean), Optional ms As Integer = 10000) As Boolean
