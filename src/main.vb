@@ -41,6 +41,7 @@ Public Class main
     End Sub
 
     Private Sub TimeClockToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TimeClockToolStripMenuItem.Click
+        LoadClockData()
         timeclock.ShowDialog(Me)
     End Sub
 
@@ -48,7 +49,16 @@ Public Class main
         options.ShowDialog(Me)
     End Sub
 
+    ''' <summary>
+    ''' Fills Clockbuf with the converter's 24 hour bytes, read from address 0020. In demonstration
+    ''' mode, with no converter, they are all zero.
+    ''' </summary>
     Public Sub LoadClockData()
+        ReDim Clockbuf(23)
+        If DemoMode Then Exit Sub
+        If CommS(5, 25, 1000, "þ" & ChrW(&H3) & ChrW(&H0) & ChrW(&H20) & ChrW(&H19)) Then
+            Array.Copy(Recbuf, Clockbuf, 24)
+        End If
     End Sub
 
     ''' <summary>

@@ -340,7 +340,7 @@ Public Class timeclock
                 ' A month above 12 becomes 0 before Maand is indexed.
                 If ddaymonth > 12 Then ddaymonth = "0"
                 LabelApparaatDatum.Text = WeekdayNames(ind) & ", " &
-                    Hex(Recbuf(0)) & " " & Maand(CInt(ddaymonth)) & yyear & Format(Recbuf(2), "")
+                    Hex(Recbuf(0)) & " " & Maand(CInt(ddaymonth)) & yyear & PadToTwoDigits(Hex(Recbuf(2)))
                 ' Only the low two bits are used. Values 0 and 3 leave the label as it was.
                 dwintersummer = Recbuf(7) And 3
                 If dwintersummer = 1 Then
@@ -572,12 +572,48 @@ Public Class timeclock
     End Sub
 
     Private Sub OpenToolStripButton_Click(sender As Object, e As EventArgs) Handles OpenToolStripButton.Click
-
+        OpenFileDialog1.InitialDirectory = PathSettingsFiles_Last
+        OpenFileDialog1.FileName = ""
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then LoadSettingsFile(OpenFileDialog1.FileName)
     End Sub
 
     Private Sub SaveToolStripButton_Click(sender As Object, e As EventArgs) Handles SaveToolStripButton.Click
+        SaveFileDialog1.InitialDirectory = PathSettingsFiles_Last
+        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then SaveSettingsFile(SaveFileDialog1.FileName)
+    End Sub
 
+    ''' <summary>
+    ''' Reads a settings file, one line per hour with the hour's byte in decimal, into the grid. Like
+    ''' a tick in the grid, this counts as a change.
+    ''' </summary>
+    Public Sub LoadSettingsFile(fileName As String)
+        Dim lines() As String = IO.File.ReadAllLines(fileName)
+        Dim row As Byte
+        ReDim Clockbuf(23)
+        For row = 0 To 23
+            Clockbuf(row) = CByte(lines(row))
+        Next
+        PathSettingsFiles_Last = IO.Path.GetDirectoryName(fileName)
+        ShowClockData()
+    End Sub
 
+    ''' <summary>
+    ''' Writes the grid's 24 hour bytes (bit 0 Monday to bit 6 Sunday, as they are sent) to a text
+    ''' file, one line per hour in decimal.
+    ''' </summary>
+    Public Sub SaveSettingsFile(fileName As String)
+        Dim lines(23) As String
+        Dim kol, row As Byte
+        Dim maxbit As Byte
+        For row = 0 To 23
+            maxbit = 0
+            For kol = 0 To 6
+                If DataGridView1(kol, row).Value = "✓" Then maxbit += Math.Pow(2, kol)
+            Next
+            lines(row) = maxbit
+        Next
+        IO.File.WriteAllLines(fileName, lines)
+        PathSettingsFiles_Last = IO.Path.GetDirectoryName(fileName)
     End Sub
 
     Private Sub ButtonGelijkZetten_Click(sender As Object, e As EventArgs) Handles ButtonGelijkZetten.Click

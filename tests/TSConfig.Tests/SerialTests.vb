@@ -8,9 +8,7 @@ Public Class SerialTests
     <Fact>
     Sub ConnectByHand()
         RunUi(Sub()
-                  Answer(Of connect)(AddressOf ConnectByHandTo)
-                  TheMain().Show()
-                  Assert.True(WaitUntil(Function() Connected AndAlso Not TheConnect().Visible))
+                  StartConnected()
                   Assert.Equal("Connecting TS4002...", TheConnect().LabelStartupMelding2.Text)
                   Assert.Equal("TS4002", ConverterType)
                   Assert.Equal("TS4002", TheMain().ToolStripStatusConverterType.Text)

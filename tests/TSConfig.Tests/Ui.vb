@@ -17,6 +17,44 @@ Module Ui
         Return Global.TSConfig.My.MyProject.Forms.connect
     End Function
 
+    Function TheTimeclock() As TSConfig.timeclock
+        Return Global.TSConfig.My.MyProject.Forms.timeclock
+    End Function
+
+    ''' <summary>Starts main and connects by hand to the stand-in on /dev/ttyUSB0.</summary>
+    Sub StartConnected()
+        Answer(Of connect)(Sub(c)
+                               c.ListBox1.SelectedItem = "/dev/ttyUSB0"
+                               c.ButtonConnect.PerformClick()
+                           End Sub)
+        TheMain().Show()
+        Assert.True(WaitUntil(Function() Connected AndAlso Not TheConnect().Visible))
+    End Sub
+
+    ''' <summary>
+    ''' Runs the steps one after another from a timer, the current one at each tick until it returns
+    ''' True, so that they run inside whatever loop the forms are in; True once all have.
+    ''' </summary>
+    Function Steps(ParamArray todo As Func(Of Boolean)()) As Func(Of Boolean)
+        Dim i As Integer
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                If todo(i)() Then i += 1
+                                If i < todo.Length Then tm.Start()
+                            End Sub
+        tm.Start()
+        Return Function() i = todo.Length
+    End Function
+
+    ''' <summary>A step that does act and is done.</summary>
+    Function Done(act As Action) As Func(Of Boolean)
+        Return Function()
+                   act()
+                   Return True
+               End Function
+    End Function
+
     ''' <summary>Runs body on a new thread, where the default instances are new, then closes the port.</summary>
     Sub RunUi(body As Action)
         Dim failure As ExceptionDispatchInfo = Nothing
