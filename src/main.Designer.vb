@@ -39,6 +39,7 @@ Partial Class main
         Me.TimRecTimeout = New System.Windows.Forms.Timer(Me.components)
         Me.TimerWacht = New System.Windows.Forms.Timer(Me.components)
         Me.TimerReceive = New System.Windows.Forms.Timer(Me.components)
+        Me.OpenFileDialogFirmware = New System.Windows.Forms.OpenFileDialog()
         Me.MenuStrip1.SuspendLayout()
         Me.StatusStrip1.SuspendLayout()
         Me.PanelMode.SuspendLayout()
@@ -140,6 +141,10 @@ Partial Class main
         Me.TimerReceive.Enabled = True
         Me.TimerReceive.Interval = 10
         '
+        'OpenFileDialogFirmware
+        '
+        Me.OpenFileDialogFirmware.Title = "Firmware file"
+        '
         'main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -183,4 +188,5 @@ Partial Class main
     Friend WithEvents TimRecTimeout As System.Windows.Forms.Timer
     Friend WithEvents TimerWacht As System.Windows.Forms.Timer
     Friend WithEvents TimerReceive As System.Windows.Forms.Timer
+    Friend WithEvents OpenFileDialogFirmware As System.Windows.Forms.OpenFileDialog
 End Class

@@ -32,8 +32,24 @@ Public Class main
         If SerPort.IsOpen Then SerPort.Close()
     End Sub
 
+    ''' <summary>
+    ''' Opens the connect dialog; a connect made earlier ends first. After a connect the firmware
+    ''' version is read; after Start in bootloader mode the firmware update begins.
+    ''' </summary>
     Private Sub OpenConnect()
+        If SerPort.IsOpen Then SerPort.Close()
+        Connected = False
+        ToolStripStatusConnect.Visible = False
         connect.ShowDialog(Me)
+        If ConnectMode = "boot" AndAlso DemoMode Then
+            AskFirmwareUpdate()
+        ElseIf Connected Then
+            ReadSoftwareVersion()
+        End If
+    End Sub
+
+    Private Sub ReadSoftwareVersion()
+        If CommS(2, 8, 1000, "þ" & ChrW(&H30)) Then softwareversie = RTrim(StringUitRecBuf(0, 8))
     End Sub
 
     Private Sub ConnectToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConnectToolStripMenuItem.Click
@@ -47,7 +63,46 @@ Public Class main
 
     Private Sub OptionsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OptionsToolStripMenuItem.Click
         options.ShowDialog(Me)
+        If RequestFirmwareUpdate Then
+            RequestFirmwareUpdate = False
+            AskFirmwareUpdate()
+        End If
     End Sub
+
+    Private Sub AskFirmwareUpdate()
+        OpenFileDialogFirmware.InitialDirectory = PathSoftwareFiles_Last
+        If OpenFileDialogFirmware.ShowDialog(Me) = DialogResult.OK Then FirmwareUpdate(OpenFileDialogFirmware.FileName)
+    End Sub
+
+    ''' <summary>
+    ''' Sends a firmware file to the converter in 64-byte blocks (FE 50, the block number, 64 bytes,
+    ''' the last block padded with FF), each answered 04, then FE 51, answered 04. On a missing or
+    ''' wrong answer it stops and says that the update failed.
+    ''' </summary>
+    Public Function FirmwareUpdate(fileName As String) As Boolean
+        Dim image() As Byte = IO.File.ReadAllBytes(fileName)
+        Dim block, i As Integer
+        Dim messw As String
+        Dim ok As Boolean = True
+        PathSoftwareFiles_Last = IO.Path.GetDirectoryName(fileName)
+        For block = 0 To (image.Length - 1) \ 64
+            messw = "þ" & ChrW(&H50) & ChrW(block \ 256) & ChrW(block Mod 256)
+            For i = block * 64 To block * 64 + 63
+                messw &= ChrW(If(i < image.Length, image(i), &HFF))
+            Next
+            ok = CommS(68, 1, 1000, messw) AndAlso Recbuf(0) = &H4
+            If Not ok Then Exit For
+        Next
+        ok = ok AndAlso CommS(2, 1, 1000, "þ" & ChrW(&H51)) AndAlso Recbuf(0) = &H4
+        If ok Then
+            FlashPerformed = True
+            ReadSoftwareVersion()
+            MsgBox("The firmware update is done." & vbCrLf & "Firmware version: " & softwareversie, MsgBoxStyle.Information)
+        Else
+            MsgBox("The firmware update failed." & vbCrLf & "Check the connection and try again.", MsgBoxStyle.Exclamation)
+        End If
+        Return ok
+    End Function
 
     ''' <summary>
     ''' Fills Clockbuf with the converter's 24 hour bytes, read from address 0020. In demonstration
