@@ -1,10 +1,5 @@
 Public Class SerialTests
 
-    Private Shared Sub ConnectByHandTo(c As connect)
-        c.ListBox1.SelectedItem = "/dev/ttyUSB0"
-        c.ButtonConnect.PerformClick()
-    End Sub
-
     <Fact>
     Sub ConnectByHand()
         RunUi(Sub()
@@ -36,7 +31,7 @@ Public Class SerialTests
                       Dim usable As Boolean
                       Dim texts = Messages()
                       Answer(Of connect)(Sub(c)
-                                             ConnectByHandTo(c)
+                                             ConnectByHandToTheStandIn(c)
                                              usable = c.Visible AndAlso c.Enabled AndAlso c.ListBox1.Enabled
                                              c.Close()
                                          End Sub)

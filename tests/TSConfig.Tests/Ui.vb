@@ -70,12 +70,15 @@ Module Ui
         Return tm
     End Function
 
-    ''' <summary>Starts main and connects by hand to the stand-in on /dev/ttyUSB0.</summary>
+    ''' <summary>Chooses /dev/ttyUSB0 in the connect dialog and clicks Connect.</summary>
+    Sub ConnectByHandToTheStandIn(c As connect)
+        c.ListBox1.SelectedItem = "/dev/ttyUSB0"
+        c.ButtonConnect.PerformClick()
+    End Sub
+
+    ''' <summary>Starts main and connects by hand to the stand-in.</summary>
     Sub StartConnected()
-        Answer(Of connect)(Sub(c)
-                               c.ListBox1.SelectedItem = "/dev/ttyUSB0"
-                               c.ButtonConnect.PerformClick()
-                           End Sub)
+        Answer(Of connect)(AddressOf ConnectByHandToTheStandIn)
         TheMain().Show()
         Assert.True(WaitUntil(Function() Connected AndAlso Not TheConnect().Visible))
     End Sub
