@@ -140,14 +140,18 @@ Public Class main
 
     ''' <summary>
     ''' While a reply is awaited, moves the waiting bytes into Recbuf once SerPort's threshold is
-    ''' reached (what DataReceived would do).
+    ''' reached (what DataReceived would do). When the port cannot be read, because the converter
+    ''' has gone, nothing is received, and CommS's timeout ends the wait.
     ''' </summary>
     Private Sub TimerReceive_Tick(sender As Object, e As EventArgs) Handles TimerReceive.Tick
         If Ontvangst OrElse Not SerPort.IsOpen Then Exit Sub
-        If SerPort.BytesToRead >= SerPort.ReceivedBytesThreshold Then
-            RecCount = SerPort.Read(Recbuf, 0, SerPort.BytesToRead)
-            Ontvangst = True
-        End If
+        Try
+            If SerPort.BytesToRead >= SerPort.ReceivedBytesThreshold Then
+                RecCount = SerPort.Read(Recbuf, 0, SerPort.BytesToRead)
+                Ontvangst = True
+            End If
+        Catch ex As IO.IOException
+        End Try
     End Sub
 
     Private Sub TimerTx_Tick(sender As Object, e As EventArgs) Handles TimerTx.Tick

@@ -174,4 +174,35 @@ Public Class TimeClockTests
         End Try
     End Sub
 
+    <Fact>
+    Sub PullingTheCableStopsMonitoringAndAConnectWorksAgain()
+        Try
+            RunUi(Sub()
+                      StartConnected()
+                      ' CommS's timeout message comes when the cable goes while a reply is awaited;
+                      ' a failed write sets CommErrorFatal instead. Messages closes what comes.
+                      Messages()
+                      Dim stopped As Boolean
+                      Steps(AddressOf Monitoring,
+                            Done(Sub() StandIn("stop all")),
+                            Function() Not Connected,
+                            Function()
+                                stopped = TheTimeclock().Visible AndAlso Not Connected
+                                TheTimeclock().Close()
+                                Return True
+                            End Function)
+                      TheMain().TimeClockToolStripMenuItem.PerformClick()
+                      Assert.True(stopped)
+                      Assert.True(TheMain().Visible)
+                      StandIn("start")
+                      Answer(Of connect)(AddressOf ConnectByHandToTheStandIn)
+                      TheMain().ConnectToolStripMenuItem.PerformClick()
+                      Assert.True(Connected)
+                      Assert.Equal("TS4002", TheMain().ToolStripStatusConverterType.Text)
+                  End Sub)
+        Finally
+            StandIn("start")
+        End Try
+    End Sub
+
 End Class
