@@ -4,6 +4,7 @@
 #   bash stubs/converter.sh start [ID] [VERSION]  (re)starts socat's linked pseudo-terminal pair,
 #        /dev/ttyUSB0 and $dir/converter, and the stand-in on the latter (ID in hex, default 57)
 #   bash stubs/converter.sh stop [all]  stops the stand-in (with all, socat too: /dev/ttyUSB0 goes)
+#        and returns once they have ended
 #   bash stubs/converter.sh run COMMAND...  runs COMMAND in a private mount namespace where the
 #        machine's own console port /dev/ttyS0 is hidden, under Xvfb where no display is set, with
 #        the Mono config in which SerialPort opens a pseudo-terminal, the stand-in started
@@ -28,7 +29,10 @@ start)
     ;;
 stop)
     for p in converter ${2:+socat}; do
-        [ -f "$dir/$p.pid" ] && kill "$(cat "$dir/$p.pid")" 2> /dev/null
+        pid=$(cat "$dir/$p.pid" 2> /dev/null) || continue
+        kill "$pid" 2> /dev/null
+        # waits until it has ended (a zombie has ended), so that an old socat removes no new links
+        for i in $(seq 100); do case "$(sed 's/.*) //' "/proc/$pid/stat" 2> /dev/null | cut -c1)" in ""|Z) break ;; esac; sleep 0.1; done
         rm -f "$dir/$p.pid"
     done
     true
