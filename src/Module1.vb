@@ -174,6 +174,13 @@ Module Module1
                     MsgBox(ex.Message)
                     Return Nothing
                 End Try
+            ElseIf numrec > 0 Then
+                main.SerPort.ReceivedBytesThreshold = numrec
+                main.TimRecTimeout.Interval = timeout
+                main.TimRecTimeout.Enabled = True
+                main.TimRecTimeout.Start()
+                RecTimeOut = False
+                Ontvangst = False
             End If
             If numrec > 0 Then
                 ' This is a busy wait that pumps messages. The loop ends only when Ontvangst or
@@ -553,7 +560,7 @@ Module Module1
     ''' Index 0 is the unknown entry, so month numbers 1 to 12 index the arrays directly.
     ''' </summary>
     Public Maand As String() = {"onbekend", "januari", "februari", "maart", "april", "mei", "juni", "juli", "augustus", "september", "oktober", "november", "december"}
-    Public Maand_EN As String() = {"unknown", "January", "February", "March", "April", "May", "June", "July", "August", "September", "Oktober", "November", "December"}
+    Public Maand_EN As String() = {"unknown", "January", "February", "March", "April", "May", "June", "July", "August", "September", "October", "November", "December"}
     ''' <summary>
     ''' Sunday appears at both index 0 and index 7, so either day numbering maps to a name.
     ''' </summary>

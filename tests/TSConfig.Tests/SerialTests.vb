@@ -55,6 +55,10 @@ Public Class SerialTests
                   ComPoort = "/dev/ttyUSB0"
                   Assert.True(Comm(1, 1, 500, {5}))
                   Assert.Equal(4, Recbuf(0))
+                  ' Receiving only waits for new bytes: the reply above does not count again.
+                  Dim texts = Messages()
+                  Assert.False(Comm(0, 1, 300, Nothing))
+                  Assert.Contains(texts, Function(t) t.StartsWith("Het apparaat reageert niet."))
               End Sub)
     End Sub
 
