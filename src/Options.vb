@@ -22,7 +22,7 @@ Public Class options
 		' see advanced button state
 		focus_temp = CInt(Val(GetSetting(Application.ProductName, "options", "advanced", "0")))
 		If focus_temp = 1 Or main.PanelMode.Visible Then
-			CheckBoxShowAdvanced.Checked = False
+			CheckBoxShowAdvanced.Checked = True
 		End If
 		CheckBoxShowAdvanced.Enabled = False
 		' With no saved value, help defaults to shown; any non-numeric value reads as 0 and hides

@@ -31,7 +31,7 @@ Public Class StartTests
     <Fact>
     Sub UntickingShowHelpHidesTheHelpNowAndAtTheNextStart()
         RunUi(Sub()
-                  Dim shown As Boolean
+                  Dim shown, extra As Boolean
                   SaveSetting("TSConfig", "options", "help", "1")
                   Dim answered As Integer
                   Answer(Of connect)(Sub(c)
@@ -41,6 +41,7 @@ Public Class StartTests
                   Answer(Of options)(Sub(o)
                                          o.CheckBoxHelp.Checked = False
                                          shown = TheMain().TextBoxHelp.Visible
+                                         extra = o.CheckBoxShowAdvanced.Checked
                                          o.Close()
                                      End Sub)
                   TheMain().Show()
@@ -48,6 +49,8 @@ Public Class StartTests
                   Assert.True(TheMain().TextBoxHelp.Visible)
                   TheMain().OptionsToolStripMenuItem.PerformClick()
                   Assert.False(shown)
+                  ' Main shows its extra (Tx and Rx) panel, so the options show it ticked.
+                  Assert.True(extra)
                   TheMain().Dispose()
                   TheMain().Show()
                   Assert.True(WaitUntil(Function() answered = 2 AndAlso Not TheConnect().Visible))
