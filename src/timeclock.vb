@@ -111,17 +111,17 @@ Public Class timeclock
 
                 messw = "þ" & ChrW(&H4) & ChrW(&H0) & "" & ChrW(&H20) & ChrW(&H19) & clockbytes
 
-                ' The controls disabled above are re-enabled only on this branch, after the first
-                ' send succeeded.
+                ' The controls disabled above are re-enabled after the send, whether it succeeded
+                ' or not, so a failed send can be retried.
                 If CommS(30, 1, 200, messw) = True Then
                     main.Wacht(100)
                     CommS(2, 0, 300, "þ" & ChrW(&H39))
                     main.Wacht(1000)
-                    GroupBoxClock.Enabled = True
-                    GroupBoxTime.Enabled = True
-                    DataGridView1.Enabled = True
                 Else
                 End If
+                GroupBoxClock.Enabled = True
+                GroupBoxTime.Enabled = True
+                DataGridView1.Enabled = True
 
                 Cursor = Cursors.Default
             End If
@@ -139,13 +139,14 @@ Public Class timeclock
                 ButtonGelijkZetten.Enabled = False
 
 
-                ddayW = Date.Today.Day
+                Dim nu As Date = Now
+                ddayW = nu.Day
                 dday = DecToHex(ddayW)
 
-                dmonthW = Date.Today.Month
+                dmonthW = nu.Month
                 dmonth = DecToHex(dmonthW)
 
-                dyearW = Date.Today.Year
+                dyearW = nu.Year
                 If dyearW > 1999 Then
                     ' Only two year digits are sent, so 2024 becomes 24.
                     dyearW = dyearW - 2000
@@ -153,16 +154,16 @@ Public Class timeclock
                     dyearW = dyearW - 1900
                 End If
 
-                dhour = (DateAndTime.TimeOfDay).Hour
+                dhour = nu.Hour
                 dhour = DecToHex(dhour)
 
-                dminute = (DateAndTime.TimeOfDay).Minute
+                dminute = nu.Minute
                 dminute = DecToHex(dminute)
 
-                dsecond = (DateAndTime.TimeOfDay).Second
+                dsecond = nu.Second
                 dsecond = DecToHex(dsecond)
 
-                ddayofweek = Date.Today.DayOfWeek
+                ddayofweek = nu.DayOfWeek
                 ' DayOfWeek has Sunday = 0. This maps it to Monday = 0 through Sunday = 6,
                 ' matching the grid columns. Example: Sunday 0 -> 7 -> 6, Wednesday 3 -> 2.
                 If ddayofweek = 0 Then ddayofweek = 7
@@ -177,17 +178,17 @@ Public Class timeclock
                     'wintertime
                 ElseIf dmonthW = 3 Then
                     ' March and October both have 31 days, so a Sunday on day 25 or later is the
-                    ' last Sunday of the month. In Get_Data, 1 is shown as wintertime and 2 as
-                    ' summertime.
+                    ' last Sunday of the month, and the switch applies from it to the month's end.
+                    ' In Get_Data, 1 is shown as wintertime and 2 as summertime.
                     If ddayW >= 25 Then
                         'last sunday
-                        If ddayofweek = 6 Then dwintersummer = 2
+                        If ddayW - (ddayofweek + 1) Mod 7 >= 25 Then dwintersummer = 2
                     End If
                 ElseIf dmonthW = 10 Then
                     dwintersummer = 2
                     If ddayW >= 25 Then
                         'last sunday
-                        If ddayofweek = 6 Then dwintersummer = 1
+                        If ddayW - (ddayofweek + 1) Mod 7 >= 25 Then dwintersummer = 1
                     End If
                 Else
                     dwintersummer = 2
@@ -512,14 +513,14 @@ Public Class timeclock
 
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
 
-        ' A column index of -1 means a row header click, which only clears the selection.
-        If e.ColumnIndex > -1 Then
+        ' A column or row index of -1 means a header click, which only clears the selection.
+        If e.ColumnIndex > -1 And e.RowIndex > -1 Then
 
-            If DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = "✓" Then 'ok
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Style.BackColor = Color.White
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = ""
+            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = "✓" Then 'ok
+                DataGridView1(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.White
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = ""
             Else
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = Format("✓", "")
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = Format("✓", "")
             End If
 
             DataGridView1.ClearSelection()
@@ -534,13 +535,13 @@ Public Class timeclock
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
 
-        If e.ColumnIndex > -1 Then
+        If e.ColumnIndex > -1 And e.RowIndex > -1 Then
 
-            If DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = "✓" Then 'ok
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Style.BackColor = Color.White
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = ""
+            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = "✓" Then 'ok
+                DataGridView1(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.White
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = ""
             Else
-                DataGridView1(e.ColumnIndex, DataGridView1.CurrentCell.RowIndex).Value = Format("✓", "")
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = Format("✓", "")
             End If
 
             DataGridView1.ClearSelection()

@@ -77,6 +77,36 @@ Public Class TimeClockTests
     End Sub
 
     <Fact>
+    Sub AFailedSendLeavesTheGridToTickAndSendAgain()
+        Try
+            RunUi(Sub()
+                      StartConnected()
+                      SetConverterHours(0)
+                      Dim texts = Messages()
+                      Dim usable As Boolean
+                      Steps(AddressOf Monitoring,
+                            Function()
+                                TheTimeclock().DataGridView1(0, 7).Value = "✓"
+                                TheTimeclock().ButtonSendSettings.PerformClick()
+                                StandIn("stop")
+                                Return True
+                            End Function,
+                            Function() Not Connected,
+                            Function()
+                                usable = TheTimeclock().DataGridView1.Enabled AndAlso TheTimeclock().GroupBoxClock.Enabled AndAlso TheTimeclock().GroupBoxTime.Enabled
+                                TheTimeclock().Close()
+                                Return True
+                            End Function)
+                      TheMain().TimeClockToolStripMenuItem.PerformClick()
+                      Assert.Contains(texts, Function(t) t.StartsWith("The device is not responding"))
+                      Assert.True(usable)
+                  End Sub)
+        Finally
+            StandIn("start")
+        End Try
+    End Sub
+
+    <Fact>
     Sub RefreshShowsWhatTheConverterHolds()
         RunUi(Sub()
                   StartConnected()
