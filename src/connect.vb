@@ -289,6 +289,7 @@ Public Class connect
             If main.SerPort.IsOpen Then main.SerPort.Close()
 
         Catch ex As Exception
+            If main.SerPort.IsOpen Then main.SerPort.Close()
             MsgBox("Error during connect." & vbCrLf & "This is the Windows error message:" & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Information)
         End Try
         lblSelectie.Text = ""
@@ -827,6 +828,7 @@ Public Class connect
                         End If
                         If main.SerPort.IsOpen Then main.SerPort.Close()
                     Catch ex As Exception
+                        If main.SerPort.IsOpen Then main.SerPort.Close()
 
                     End Try
                 Next
