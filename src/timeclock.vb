@@ -94,7 +94,7 @@ Public Class timeclock
                     maxbit = 0
                     kol = 0
                     Do
-                        If DataGridView1(kol, row).Value = "✓" Then
+                        If DataGridView1(kol, row).Value = CHECKMARK Then
                             ' Column index kol is bit kol of the hour byte, Monday bit 0 to Sunday
                             ' bit 6. The indexer uses column Index, not DisplayIndex, so
                             ' reordering columns by dragging does not change the mapping. Example:
@@ -109,7 +109,7 @@ Public Class timeclock
                 clockbytes &= ChrW(&H1)
 
 
-                messw = "þ" & ChrW(&H4) & ChrW(&H0) & "" & ChrW(&H20) & ChrW(&H19) & clockbytes
+                messw = "þ" & ChrW(&H4) & ChrW(&H0) & ChrW(&H20) & ChrW(&H19) & clockbytes
 
                 ' The controls disabled above are re-enabled after the send, whether it succeeded
                 ' or not, so a failed send can be retried.
@@ -117,7 +117,6 @@ Public Class timeclock
                     main.Wacht(100)
                     CommS(2, 0, 300, "þ" & ChrW(&H39))
                     main.Wacht(1000)
-                Else
                 End If
                 GroupBoxClock.Enabled = True
                 GroupBoxTime.Enabled = True
@@ -168,7 +167,6 @@ Public Class timeclock
                 ' matching the grid columns. Example: Sunday 0 -> 7 -> 6, Wednesday 3 -> 2.
                 If ddayofweek = 0 Then ddayofweek = 7
                 ddayofweek = ddayofweek - 1
-                dwintersummer = ddayofweek
                 'wintersummer
                 dwintersummer = 1
 
@@ -275,14 +273,12 @@ Public Class timeclock
             clock = Clockbuf(row)
             bitsh = 0
             Do
-                Dim inti As Byte
-                inti = bitsh
                 If (clock And CInt(Math.Pow(2, bitsh))) > 0 Then
-                    DataGridView1(inti, row).Value = "✓"
+                    DataGridView1(bitsh, row).Value = CHECKMARK
 
                 Else
-                    DataGridView1(inti, row).Value = ""
-                    DataGridView1(inti, row).Style.BackColor = Color.White
+                    DataGridView1(bitsh, row).Value = ""
+                    DataGridView1(bitsh, row).Style.BackColor = Color.White
 
                 End If
 
@@ -316,12 +312,8 @@ Public Class timeclock
             Dim ddaymonth As String
             Dim dtime As String
             Dim dhourW, dminuteW, dsecondW As String
-            Dim dday, dmonth, dyear As Byte
             Dim dwintersummer As Byte
 
-            dday = Recbuf(0)
-            dmonth = Recbuf(1)
-            dyear = Recbuf(2)
             ' Time fields are shown through Hex(), so byte &H23 displays as "23". The values sent
             ' in monitor go through DecToHex before being written.
             dhourW = PadToTwoDigits(Hex(Recbuf(3)))
@@ -357,10 +349,9 @@ Public Class timeclock
             ' request.
             If main.SerPort.IsOpen Then
                 Dim teller As Integer
-                Dim temp1 As Byte
                 RecCount = main.SerPort.BytesToRead
                 For teller = 1 To RecCount
-                    temp1 = main.SerPort.ReadByte()
+                    main.SerPort.ReadByte()
                 Next
             End If
 
@@ -448,7 +439,6 @@ Public Class timeclock
         For colIndex = 0 To 6
             w = w + DataGridView1.Columns(colIndex).Width
         Next
-        w += 0
         DataGridView1.Width = w
 
 
@@ -516,11 +506,11 @@ Public Class timeclock
         ' A column or row index of -1 means a header click, which only clears the selection.
         If e.ColumnIndex > -1 And e.RowIndex > -1 Then
 
-            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = "✓" Then 'ok
+            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = CHECKMARK Then 'ok
                 DataGridView1(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.White
                 DataGridView1(e.ColumnIndex, e.RowIndex).Value = ""
             Else
-                DataGridView1(e.ColumnIndex, e.RowIndex).Value = Format("✓", "")
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = CHECKMARK
             End If
 
             DataGridView1.ClearSelection()
@@ -537,11 +527,11 @@ Public Class timeclock
 
         If e.ColumnIndex > -1 And e.RowIndex > -1 Then
 
-            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = "✓" Then 'ok
+            If DataGridView1(e.ColumnIndex, e.RowIndex).Value = CHECKMARK Then 'ok
                 DataGridView1(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.White
                 DataGridView1(e.ColumnIndex, e.RowIndex).Value = ""
             Else
-                DataGridView1(e.ColumnIndex, e.RowIndex).Value = Format("✓", "")
+                DataGridView1(e.ColumnIndex, e.RowIndex).Value = CHECKMARK
             End If
 
             DataGridView1.ClearSelection()
@@ -609,7 +599,7 @@ Public Class timeclock
         For row = 0 To 23
             maxbit = 0
             For kol = 0 To 6
-                If DataGridView1(kol, row).Value = "✓" Then maxbit += Math.Pow(2, kol)
+                If DataGridView1(kol, row).Value = CHECKMARK Then maxbit += Math.Pow(2, kol)
             Next
             lines(row) = maxbit
         Next
