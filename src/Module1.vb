@@ -263,12 +263,11 @@ Module Module1
                         ' they are not mistaken for the reply.
                         RecCount = main.SerPort.BytesToRead
                         For wf = 1 To RecCount
-                            i = main.SerPort.ReadByte
+                            main.SerPort.ReadByte()
                         Next
                         Application.DoEvents()
                         main.Wacht(200)
 
-                    Else
                     End If
                 Next
                 DontCheckAvailableComPorts = False
@@ -336,9 +335,6 @@ Module Module1
                         If IgnoreTimeOut Then
                             Return Nothing
                         End If
-                        If TaalIndex = 0 Then
-                        ElseIf TaalIndex = 1 Then
-                        End If
                         If Not SkipTimeoutMessage Then
                             If ApplicationIsClosing Then
                                 Return Nothing
@@ -372,9 +368,6 @@ Module Module1
                     End If
                     Connected = True
                     NoConnectionYet = False
-                    If TaalIndex = 0 Then
-                    ElseIf TaalIndex = 1 Then
-                    End If
                     main.LabelRx.BackColor = Color.Green
                     main.TimerRx.Interval = 100
                     main.TimerRx.Enabled = True
@@ -547,13 +540,13 @@ Module Module1
     ''' Left-pads with zeros up to num characters. For example, ("7", 3) gives "007". Strings
     ''' already num characters or longer are returned unchanged.
     ''' </summary>
-    Public Function ddSFormat(x As String, num As Byte) As String
+    Public Function PadToDigits(x As String, num As Byte) As String
         Dim i As Byte
-        ddSFormat = x  ' Function to add leading zero's to String 
+        PadToDigits = x  ' Function to add leading zero's to String 
         For i = 1 To num ' repeat added zero for num values given 
-            If ddSFormat.Length < num Then ddSFormat = "0" & ddSFormat
+            If PadToDigits.Length < num Then PadToDigits = "0" & PadToDigits
         Next
-        Return ddSFormat
+        Return PadToDigits
     End Function
 
     ''' <summary>

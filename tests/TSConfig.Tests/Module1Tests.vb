@@ -30,8 +30,8 @@ Public Class Module1Tests
         Assert.Equal("07", PadToTwoDigits("7"))
         Assert.Equal("", PadToTwoDigits(""))
         Assert.Equal("123", PadToTwoDigits("123"))
-        Assert.Equal("007", ddSFormat("7", 3))
-        Assert.Equal("1234", ddSFormat("1234", 3))
+        Assert.Equal("007", PadToDigits("7", 3))
+        Assert.Equal("1234", PadToDigits("1234", 3))
     End Sub
 
     <Fact>
