@@ -7,7 +7,7 @@ Public Class connect
         ListBox1.Items.Clear()
         Module1.DontCheckAvailableComPorts = True
         For Each sp As String In My.Computer.Ports.SerialPortNames
-            ListBox1.Items.Add(Format(sp, ""))
+            ListBox1.Items.Add(sp)
         Next
         ToolTip2.SetToolTip(RadioButtonCOMmanual, "Select the COM port that appears after connecting the USB cable to the converter" & Environment.NewLine & "Then click Connect")
         ToolTip2.SetToolTip(RadioButtonCOMauto, "All available COM ports are tested to search for a converter to connect with")
@@ -55,11 +55,10 @@ Public Class connect
             main.SerPort.BaudRate = Module1.BaudRateValue
             main.SerPort.DtrEnable = True
             main.SerPort.RtsEnable = True
-            Dim c As Byte
             main.SerPort.Open()
             RecCount = main.SerPort.BytesToRead
             For a = 1 To RecCount
-                c = main.SerPort.ReadByte
+                main.SerPort.ReadByte()
             Next
             If ApplicationIsClosing Then Exit Sub
             If CommS(1, 1, 100, Chr(5)) Then
@@ -71,7 +70,7 @@ Public Class connect
                     main.Wacht(500)
 
                     If CommS(5, 1, 1000, "") Then
-                        LabelStartupMelding2.Text = "Device (ID = " & Format(Recbuf(0), "") & ") is not supported yet, please update TSConfig software"
+                        LabelStartupMelding2.Text = "Device (ID = " & Recbuf(0) & ") is not supported yet, please update TSConfig software"
 
                         If Recbuf(0) = &H36 Then
                             Connected = True
@@ -283,8 +282,6 @@ Public Class connect
                     End If
 
                 End If
-            Else
-
             End If
             If main.SerPort.IsOpen Then main.SerPort.Close()
 
@@ -517,8 +514,6 @@ Public Class connect
 
     Sub CheckAvailableComPorts()
 
-        Dim c As Byte
-
         ' check connection
         If Connected Then
             For Each sp As String In My.Computer.Ports.SerialPortNames
@@ -539,13 +534,13 @@ Public Class connect
                 If main.ComCount <> COMcount Then
                     ListBox1.Items.Clear()
                     For Each sp As String In My.Computer.Ports.SerialPortNames
-                        ListBox1.Items.Add(Format(sp, ""))
+                        ListBox1.Items.Add(sp)
                     Next
                     lblSelectie.Text = "-"
                     ButtonConnect.Enabled = False
 
                     main.ComCount = COMcount
-                    System.Windows.Forms.Application.DoEvents()
+                    Application.DoEvents()
                 End If
             End If
             If RadioButtonCOMauto.Checked Then
@@ -557,11 +552,11 @@ Public Class connect
                 If main.ComCount <> COMcount Then
                     ListBox1.Items.Clear()
                     For Each sp As String In My.Computer.Ports.SerialPortNames
-                        ListBox1.Items.Add(Format(sp, ""))
+                        ListBox1.Items.Add(sp)
                     Next
 
                     main.ComCount = COMcount
-                    System.Windows.Forms.Application.DoEvents()
+                    Application.DoEvents()
 
                 End If
 
@@ -581,7 +576,7 @@ Public Class connect
                         main.SerPort.Open()
                         RecCount = main.SerPort.BytesToRead
                         For a = 1 To RecCount
-                            c = main.SerPort.ReadByte
+                            main.SerPort.ReadByte()
                         Next
                         If ApplicationIsClosing Then Exit Sub
                         If CommS(1, 1, 100, Chr(5)) Then
@@ -595,7 +590,7 @@ Public Class connect
                                 main.Wacht(500)
 
                                 If CommS(5, 1, 1000, "") Then
-                                    LabelStartupMelding2.Text = "Device (ID = " & Format(Recbuf(0), "") & ") is not supported yet, please update TSConfig software"
+                                    LabelStartupMelding2.Text = "Device (ID = " & Recbuf(0) & ") is not supported yet, please update TSConfig software"
 
                                     If Recbuf(0) = &H36 Then
                                         Connected = True
