@@ -7,7 +7,7 @@ Public Class options
 	End Sub
 
 	Private Sub options_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-		Dim focus_temp As Integer
+		Dim setting As Integer
 		Dim tempx As Integer
 		Dim tempy As Integer
 
@@ -20,15 +20,15 @@ Public Class options
 		tempy = main.Location.Y + 50
 		Me.Location = New Point(tempx, tempy)
 		' see advanced button state
-		focus_temp = CInt(Val(GetSetting(Application.ProductName, "options", "advanced", "0")))
-		If focus_temp = 1 Or main.PanelMode.Visible Then
+		setting = CInt(Val(GetSetting(Application.ProductName, "options", "advanced", "0")))
+		If setting = 1 Or main.PanelMode.Visible Then
 			CheckBoxShowAdvanced.Checked = True
 		End If
 		CheckBoxShowAdvanced.Enabled = False
 		' With no saved value, help defaults to shown; any non-numeric value reads as 0 and hides
 		' it.
-		focus_temp = CInt(Val(GetSetting(Application.ProductName, "options", "help", "1")))
-		If focus_temp = 1 Then
+		setting = CInt(Val(GetSetting(Application.ProductName, "options", "help", "1")))
+		If setting = 1 Then
 			CheckBoxHelp.Checked = True
 			main.TextBoxHelp.Visible = True
 			main.GroupBoxHelp.Text = "Help"
